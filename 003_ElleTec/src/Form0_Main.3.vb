@@ -1,0 +1,4 @@
+Partial Public Class Form0_Main
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,50 @@
+Partial Class Form0_Main
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents voidReceipt As System.Windows.Forms.CheckBox
+    Friend WithEvents timeSetting As System.Windows.Forms.CheckBox
+    Friend WithEvents dailyClosure As System.Windows.Forms.CheckBox
+    Friend WithEvents closeNoFiscal As System.Windows.Forms.CheckBox
+    Friend WithEvents programExit As System.Windows.Forms.CheckBox
+    Friend WithEvents opSettings As System.Windows.Forms.TabPage
+    Friend WithEvents FreeRunning As System.Windows.Forms.RadioButton
+    Friend WithEvents SingleShot As System.Windows.Forms.RadioButton
+    Friend WithEvents GroupBox6 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox9 As System.Windows.Forms.GroupBox
+    Friend WithEvents LanguageComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents errManagement As System.Windows.Forms.TabPage
+    Friend WithEvents enableCommands As System.Windows.Forms.TabPage
+    Friend WithEvents countryOptions As System.Windows.Forms.TabPage
+    Friend WithEvents FiscalCoutryBox As System.Windows.Forms.GroupBox
+    Friend WithEvents countryComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents GreeceCountry As System.Windows.Forms.PictureBox
+    Friend WithEvents ItalyCountry As System.Windows.Forms.PictureBox
+    Friend WithEvents UkLan As System.Windows.Forms.PictureBox
+    Friend WithEvents ItalyLan As System.Windows.Forms.PictureBox
+    Friend WithEvents GreeceLan As System.Windows.Forms.PictureBox
+    Friend WithEvents ditronFormat As System.Windows.Forms.RadioButton
+    Friend WithEvents mivolixFormat As System.Windows.Forms.RadioButton
+    Friend WithEvents fileFormatBox As System.Windows.Forms.GroupBox
+    Friend WithEvents noSetUpMessage1 As System.Windows.Forms.Label
+    Friend WithEvents noSetUpMessage2 As System.Windows.Forms.Label
+    Friend WithEvents tabControl As System.Windows.Forms.TabControl
+    Friend WithEvents noSetUpMessage3 As System.Windows.Forms.Label
+    Friend WithEvents Prn1_Com As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents ComPortBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Prn2_Com As System.Windows.Forms.NumericUpDown
+    Friend WithEvents ComPortBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Prn3_Com As System.Windows.Forms.NumericUpDown
+    Friend WithEvents ComPortBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Prn4_Com As System.Windows.Forms.NumericUpDown
+    Friend WithEvents paperNearToEnd As System.Windows.Forms.GroupBox
+    Friend WithEvents restricted As System.Windows.Forms.RadioButton
+    Friend WithEvents always As System.Windows.Forms.RadioButton
+    Friend WithEvents transferFile As System.Windows.Forms.GroupBox
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents dailyTransferPath As System.Windows.Forms.TextBox
+    Friend WithEvents noSetUpMessage4 As System.Windows.Forms.Label
+End Class
