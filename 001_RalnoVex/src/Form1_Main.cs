@@ -55,6 +55,12 @@ namespace RalnoVex
 		private AxMelreRa.AxMivolixFPControl axMivolixFPControl1;
 		private System.Windows.Forms.Timer timer1;
 
+		[STAThread]
+		static void Main()
+		{
+			Application.Run(new Form1_Main());
+		}
+
 		public Form1_Main()
 		{
 			//
@@ -780,7 +786,7 @@ namespace RalnoVex
 				timer1.Interval = 50;
 				timer1.Enabled = true;
 				timer1.Start();
-				axMivolixFPControl1.EuroSettings = (MelreRa.enumEPS_EUROSETTINGS) (0+2);
+				axMivolixFPControl1.EuroSettings = (Melrera.enumEPS_EUROSETTINGS) (0+2);
 
 				int sec1,sec2,sec;
 				short status = 0;

@@ -103,9 +103,12 @@ namespace Melrera {
     public interface __MivolixFPControl {
     }
     
-    [TypeLibTypeAttribute((TypeLibTypeFlags.FControl | TypeLibTypeFlags.FHidden))]
     [GuidAttribute("A713F2CB-687E-11D4-A33B-8A4ECCE63E52")]
     public delegate void __MivolixFPControl_FPErrorEventHandler(ref short a1, ref int a2);
+    
+    // The driver's euro settings; its callers only cast numbers to it.
+    public enum enumEPS_EUROSETTINGS {
+    }
 }
 namespace Melrera {
     using System;
