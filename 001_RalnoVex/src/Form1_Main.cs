@@ -143,14 +143,14 @@ namespace RalnoVex
 			baudRateCombo.Items.Add("38400");
 			baudRateCombo.Items.Add("57600");
 		
-			baudRateCombo.SelectedItem=0;
+			baudRateCombo.SelectedIndex=0;
 			baudRateCombo.Text="9600";	
 	
 			parityCombo.Items.Add("N");
 			parityCombo.Items.Add("O");
 			parityCombo.Items.Add("E");
 		
-			parityCombo.SelectedItem=0;
+			parityCombo.SelectedIndex=0;
 			parityCombo.Text="N";	
 
 			dataBit.Value = 8;
@@ -251,7 +251,7 @@ namespace RalnoVex
 												}
 											}
 											break;
-										case  "fullsynk":
+										case  "fullsync":
 											if(tr.AttributeCount > 0)
 											{
 												while (tr.MoveToNextAttribute ())
@@ -313,21 +313,21 @@ namespace RalnoVex
 															{
 																case "9600":
 																	baudRateCombo.Text="9600";	
-																	baudRateCombo.SelectedItem=0;
+																	baudRateCombo.SelectedIndex=0;
 																	break;
 																case "19200":
 																	baudRateCombo.Text="19200";	
-																	baudRateCombo.SelectedItem=1;
+																	baudRateCombo.SelectedIndex=1;
 																	break;
 																case "38400":
 																	baudRateCombo.Text="38400";	
-																	baudRateCombo.SelectedItem=2;
+																	baudRateCombo.SelectedIndex=2;
 																	break;
 																// Any value not listed above, including an empty
 																// one, is treated as 57600.
 																default:
 																	baudRateCombo.Text="57600";	
-																	baudRateCombo.SelectedItem=3;
+																	baudRateCombo.SelectedIndex=3;
 																	break;
 															}
 															break;
@@ -339,16 +339,16 @@ namespace RalnoVex
 																case "E":
 																case "e":
 																	parityCombo.Text="E";	
-																	parityCombo.SelectedItem=2;
+																	parityCombo.SelectedIndex=2;
 																	break;
 																case "O":
 																case "o":
 																	parityCombo.Text="O";	
-																	parityCombo.SelectedItem=1;
+																	parityCombo.SelectedIndex=1;
 																	break;
 																default:
 																	parityCombo.Text="N";	
-																	parityCombo.SelectedItem=0;
+																	parityCombo.SelectedIndex=0;
 																	break;
 															}
 															break;
@@ -693,7 +693,7 @@ namespace RalnoVex
 					//Italian
 					warningLbl.Text =  "Avviso: Il setup della comunicazione effettuato con questo programma\n";
 					warningLbl.Text += "            è prioritario rispetto a quello effettuato con altri programmi\n";
-					warningLbl.Text += "            basati sul driver 'MelreRa.ocx\n'";
+					warningLbl.Text += "            basati sul driver 'MelreRa.ocx'\n";
 				}
 			}
 			else
