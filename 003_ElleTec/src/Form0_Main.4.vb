@@ -2318,6 +2318,7 @@ Partial Public Class Form0_Main
         Me.restricted.Size = New System.Drawing.Size(83, 17)
         Me.restricted.TabIndex = 21
         Me.restricted.Text = "Restricted"
+        Me.restricted.Visible = False
         Me.restricted.UseVisualStyleBackColor = True
         '
         'always
@@ -2330,6 +2331,7 @@ Partial Public Class Form0_Main
         Me.always.TabIndex = 20
         Me.always.TabStop = True
         Me.always.Text = "Always"
+        Me.always.Visible = False
         Me.always.UseVisualStyleBackColor = True
         '
         'enableCommands
