@@ -15,39 +15,26 @@ namespace RalnoVex.Tests
 	/// The Test button, through the driver stand-in, against a TcpListener on 127.0.0.1 that plays
 	/// the printer.
 	/// </summary>
-	public class CommunicationTestTests : IDisposable
+	public class CommunicationTestTests : RalnoVexTests
 	{
 		private const string Prompt = "Assicurarsi che la stampante sia \ncollegata correttamente ed accesa\n\n";
 		private const string OK = "Communication OK\n\n";
 		private const string KO = "Communication KO\n\n";
 
-		private readonly string systemRoot;
 		private readonly TcpListener printer = new TcpListener(IPAddress.Loopback, 0);
-		private Form1_Main form;
 
 		public CommunicationTestTests()
 		{
-			systemRoot = Path.Combine(Path.GetTempPath(), "ralnovex-" + Guid.NewGuid().ToString("N"));
-			Directory.CreateDirectory(Path.Combine(systemRoot, "system32"));
-			Environment.SetEnvironmentVariable("SystemRoot", systemRoot);
-			glbVars.inputComPort = 0;
 			printer.Start();
-			File.WriteAllText(Path.Combine(systemRoot, "system32", "RalnoVex.xml"), "<ralnovex><communication modality=\"TCP\" ipAddress=\"127.0.0.1\" tcpPortNumber=\""
+			File.WriteAllText(SettingsFile, "<ralnovex><communication modality=\"TCP\" ipAddress=\"127.0.0.1\" tcpPortNumber=\""
 				+ ((IPEndPoint)printer.LocalEndpoint).Port + "\" /></ralnovex>", Encoding.Unicode);
-			form = new Form1_Main();
-			form.Show();
+			Start();
 		}
 
-		public void Dispose()
+		public override void Dispose()
 		{
 			printer.Stop();
-			form.Dispose();
-			Directory.Delete(systemRoot, true);
-		}
-
-		private Control Find(string name)
-		{
-			return form.Controls.Find(name, true)[0];
+			base.Dispose();
 		}
 
 		/// <summary>
@@ -72,11 +59,11 @@ namespace RalnoVex.Tests
 					}
 				};
 				answering.Start();
-				((Button)Find("communicationTest")).PerformClick();
+				Find<Button>("communicationTest").PerformClick();
 			}
-			Assert.False(Find("progressBar1").Visible);
-			Assert.True(Find("communicationTest").Enabled);
-			Assert.True(Find("exitButton").Enabled);
+			Assert.False(Find<Control>("progressBar1").Visible);
+			Assert.True(Find<Control>("communicationTest").Enabled);
+			Assert.True(Find<Control>("exitButton").Enabled);
 			return shown;
 		}
 
