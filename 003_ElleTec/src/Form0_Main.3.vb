@@ -12,6 +12,7 @@ Partial Public Class Form0_Main
             LanguageComboBox.Items.AddRange(New Object() {"English", "Italian", "Greek"})
             countryComboBox.Items.AddRange(New Object() {"Italy", "Greece"})
             CheckModeBox.Items.Add("MD5")
+            ' Selecting the designer's items fires the combos' SelectedIndexChanged.
             LanguageComboBox.SelectedItem = LanguageComboBox.Text
             countryComboBox.SelectedItem = countryComboBox.Text
             CheckModeBox.SelectedItem = CheckModeBox.Text
@@ -35,8 +36,6 @@ Partial Public Class Form0_Main
             EnableMsgBox_CheckedChanged(Me, EventArgs.Empty)
             EnaNearToEndPaperMsg_CheckedChanged(Me, EventArgs.Empty)
             checkEFTPOS_CheckedChanged(Me, EventArgs.Empty)
-            LanguageComboBox_SelectedIndexChanged(Me, EventArgs.Empty)
-            countryComboBox_SelectedIndexChanged(Me, EventArgs.Empty)
         Catch ex As Exception
             ShowErrorMessage(ERROR_Form0_Main_Load, ex)
         Finally
