@@ -41,6 +41,9 @@ namespace RalnoVex.Tests
 		{
 			form = new Form1_Main();
 			form.Show();
+			// Lets the new window finish showing: under Mono a message box shown before then
+			// can close at once, answering Cancel.
+			Application.DoEvents();
 			return form;
 		}
 

@@ -27,6 +27,9 @@ Public Class Form0MainTests
     Private Function Start() As Form0_Main
         form = ElleTec.My.MyProject.Forms.Form0_Main
         form.Show()
+        ' Lets the new window finish showing: under Mono a message box shown before then can
+        ' close at once.
+        Application.DoEvents()
         Return form
     End Function
 
