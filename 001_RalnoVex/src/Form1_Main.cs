@@ -124,18 +124,18 @@ namespace RalnoVex
 					communicationSetUpEnable.Checked = true;
 					rs232Selected.Checked = true;
 					
-					// "-COM5" becomes "5", so the port is 5. Int32.Parse throws if the rest is not
-					// a number.
+					// "-COM5" becomes "5", so the port is 5. If the rest is not a number, the port
+					// is 0, as if no -COM argument was given.
 					string tmpCom = commandLineArgs[i].Substring(4);
-					glbVars.inputComPort = Int32.Parse(tmpCom);
+					Int32.TryParse(tmpCom, out glbVars.inputComPort);
 				}
 			}
 
 			// 0 means no -COM argument was given. A given port takes priority over the commPort
-			// stored in the file.
+			// stored in the file, clamped to 1..20, the comPort range.
 			if(glbVars.inputComPort != 0)
 			{
-				comPort.Value = glbVars.inputComPort;
+				comPort.Value = Math.Min(Math.Max(glbVars.inputComPort, 1), 20);
 			}
 
 			baudRateCombo.Items.Add("9600");
@@ -162,9 +162,16 @@ namespace RalnoVex
 			// Writing straight after reading rewrites the file in normalised form. Clamped sizes
 			// and ports, lowercase parity and any default baud rate are saved back.
 			Read_RalnoVex_Xml();
+			// The reader resets the setup, so a -COM argument's serial setup is applied again,
+			// ahead of whatever the file's communication element holds.
+			if(glbVars.inputComPort != 0)
+			{
+				communicationSetUpEnable.Checked = true;
+				rs232Selected.Checked = true;
+			}
 			Write_RalnoVex_Xml();
 							
-			// Test is offered only when the file held a communication element.
+			// Test is offered only when the file or a -COM argument set communication up.
 			if(communicationSetUpEnable.Checked == true)
 			{
 				communicationTest.Enabled = true;
@@ -829,6 +836,7 @@ namespace RalnoVex
 							status = 0;
 							break;
 						}
+						status = 1;
 					}
 				}
 				if(status == 0)

@@ -110,6 +110,28 @@ namespace RalnoVex.Tests
 		public void Arguments_SetTheLanguageAndThePort(string arguments, string expected)
 		{
 			WriteSettings("<communication modality=\"SERIAL\" commPort=\"3\" baudRate=\"9600\" parity=\"n\" dataBit=\"8\" stopBit=\"1\" />");
+
+			Assert.Equal(expected, StartWith(arguments));
+		}
+
+		// A -COM argument sets serial up over a file without communication or with TCP; a port
+		// above 20 is lowered to 20, and one without digits counts as none.
+		[Theory]
+		[InlineData("", "-COM5", "<communication modality=\"SERIAL\" commPort=\"5\"")]
+		[InlineData("<communication modality=\"TCP\" ipAddress=\"127.0.0.1\" tcpPortNumber=\"9100\" />", "-COM25",
+			"<communication modality=\"SERIAL\" commPort=\"20\"")]
+		[InlineData("<communication modality=\"TCP\" ipAddress=\"127.0.0.1\" tcpPortNumber=\"9100\" />", "-COM",
+			"<communication modality=\"TCP\" ipAddress=\"127.0.0.1\"")]
+		public void ComArgument_SetsSerialUpWhateverTheFileHolds(string communication, string argument, string expected)
+		{
+			WriteSettings(communication);
+
+			Assert.StartsWith("Italian;True;", StartWith(argument));
+			Assert.Contains(expected, Settings());
+		}
+
+		private string StartWith(string arguments)
+		{
 			ProcessStartInfo start = new ProcessStartInfo("mono", "\"" + new Uri(typeof(ArgumentsHost).Assembly.CodeBase).LocalPath + "\" " + arguments);
 			start.UseShellExecute = false;
 			start.RedirectStandardOutput = true;
@@ -118,8 +140,7 @@ namespace RalnoVex.Tests
 			{
 				string output = host.StandardOutput.ReadToEnd().Trim();
 				host.WaitForExit();
-
-				Assert.Equal(expected, output);
+				return output;
 			}
 		}
 
