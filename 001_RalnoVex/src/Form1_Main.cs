@@ -81,7 +81,7 @@ namespace RalnoVex
 		/// </summary>
 		private void Form1_Main_Load(object sender, System.EventArgs e)
 		{
-		   string AssemblyName = Assembly.GetExecutingAssembly().GetName().Name.ToString();
+		   string AssemblyName = Assembly.GetExecutingAssembly().GetName().Name;
 		   string AssemblyVersion = Assembly.GetExecutingAssembly().GetName().Version.ToString();
 		   string OCXVersion;
 
@@ -126,8 +126,7 @@ namespace RalnoVex
 					
 					// "-COM5" becomes "5", so the port is 5. If the rest is not a number, the port
 					// is 0, as if no -COM argument was given.
-					string tmpCom = commandLineArgs[i].Substring(4);
-					Int32.TryParse(tmpCom, out glbVars.inputComPort);
+					Int32.TryParse(commandLineArgs[i].Substring(4), out glbVars.inputComPort);
 				}
 			}
 
@@ -809,8 +808,7 @@ namespace RalnoVex
 					{
 						axMivolixFPControl1.PortClose();
 					}
-					System.DateTime dt = System.DateTime.Now;
-					sec1 = dt.Second;
+					sec1 = System.DateTime.Now.Second;
 
 
 					try

@@ -30,10 +30,8 @@ namespace Melrera {
         private System.Runtime.InteropServices.ComTypes.IConnectionPoint m_ConnectionPoint;
         
         private void Init() {
-            System.Runtime.InteropServices.ComTypes.IConnectionPoint tempConnectionPoint = null;
             System.Guid tmpGUID = new System.Guid(new byte[] { 103, 181, 124, 197, 162, 18, 131, 66, 174, 208, 80, 37, 223, 129, 84, 19 });
-            m_ConnectionPointContainer.FindConnectionPoint(ref tmpGUID, out tempConnectionPoint);
-            this.m_ConnectionPoint = ((System.Runtime.InteropServices.ComTypes.IConnectionPoint)(tempConnectionPoint));
+            m_ConnectionPointContainer.FindConnectionPoint(ref tmpGUID, out this.m_ConnectionPoint);
             this.m_aEventSinkHelpers = new System.Collections.ArrayList();
         }
         
@@ -44,9 +42,7 @@ namespace Melrera {
                     this.Init();
                 }
                 __MivolixFPControl_SinkHelper tmpSinkHelper = new __MivolixFPControl_SinkHelper();
-                int tmpCookie = 0;
-                this.m_ConnectionPoint.Advise(((object)(tmpSinkHelper)), out tmpCookie);
-                tmpSinkHelper.m_dwCookie = tmpCookie;
+                this.m_ConnectionPoint.Advise(tmpSinkHelper, out tmpSinkHelper.m_dwCookie);
                 tmpSinkHelper.m_FPErrorDelegate = value;
                 this.m_aEventSinkHelpers.Add(tmpSinkHelper);
             }
